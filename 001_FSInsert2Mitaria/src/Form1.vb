@@ -226,13 +226,14 @@ Public Class Form1
                 dane.Columns(ii).ReadOnly = True
             Next ii
 
-            ' Column lookup by name ignores case, so "Zaznacz" finds zaznacz.
-            dane.Columns("Zaznacz").Visible = True
-            dane.Columns("Zaznacz").Width = 70
-            dane.Columns("Zaznacz").ReadOnly = False
-            dane.Columns("Zaznacz").HeaderText = "Zaznacz"
-            dane.Columns("Zaznacz").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-            dane.Columns("Zaznacz").DisplayIndex = 1
+            ' Column lookup by name may be case-sensitive (Mono), so names are spelled as the query
+            ' spells them.
+            dane.Columns("zaznacz").Visible = True
+            dane.Columns("zaznacz").Width = 70
+            dane.Columns("zaznacz").ReadOnly = False
+            dane.Columns("zaznacz").HeaderText = "Zaznacz"
+            dane.Columns("zaznacz").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            dane.Columns("zaznacz").DisplayIndex = 1
 
             dane.Columns("dok_DataWyst").Visible = True
             dane.Columns("dok_DataWyst").Width = 80
@@ -240,11 +241,11 @@ Public Class Form1
             dane.Columns("dok_DataWyst").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             dane.Columns("dok_DataWyst").DisplayIndex = 2
 
-            dane.Columns("dok_NrPelny").Visible = True
-            dane.Columns("dok_NrPelny").Width = 130
-            dane.Columns("dok_NrPelny").HeaderText = "Numer dokumentu"
-            dane.Columns("dok_NrPelny").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-            dane.Columns("dok_NrPelny").DisplayIndex = 3
+            dane.Columns("dok_nrPelny").Visible = True
+            dane.Columns("dok_nrPelny").Width = 130
+            dane.Columns("dok_nrPelny").HeaderText = "Numer dokumentu"
+            dane.Columns("dok_nrPelny").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+            dane.Columns("dok_nrPelny").DisplayIndex = 3
 
             dane.Columns("adrh_nazwa").Visible = True
             dane.Columns("adrh_nazwa").Width = 380
