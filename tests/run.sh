@@ -2,6 +2,7 @@
 # Builds every part and runs the Visual Basic tests under Mono and Xvfb.
 set -eo pipefail
 cd "$(dirname "$0")/.."
+bash stubs/SqlServerStandIn/start.sh
 dotnet build tests/FSInsert2Mitaria.Tests/FSInsert2Mitaria.Tests.vbproj -nologo -v q
 export MONO_IOMAP=all
 xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe \

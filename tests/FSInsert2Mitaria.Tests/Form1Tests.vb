@@ -1,5 +1,3 @@
-Imports Xunit
-Imports FSInsert2Mitaria
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

@@ -1,0 +1,38 @@
+
+Public Class BazaTests
+
+    <Fact>
+    Public Sub Konfiguracja_FirstWriteCreatesTheTable_AndANewObjectReadsItBack()
+        Dim conn As StructBazaSQL_NonCOM = Polacz()
+        Assert.True(sql_Exec(conn.SqlConn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0))
+        Try
+            Dim konf As New Konfiguracja_RALSAZA(conn.SqlConn, SystemRodzajDatEnum.Konfiguracja, Form1.ProgramNumer)
+            konf.VInt1 = 1
+            konf.VInt2 = 0
+            konf.VStr1 = "/tmp/eksport Łódź"
+            konf.VBool3 = True
+            konf.VMoney2 = 12.5
+            Assert.True(konf.WriteConfig())
+
+            Dim odczyt As New Konfiguracja_RALSAZA(conn.SqlConn, SystemRodzajDatEnum.Konfiguracja, Form1.ProgramNumer)
+            Assert.False(odczyt.DefaultData)
+            Assert.Equal(1, odczyt.VInt1)
+            Assert.Equal(0, odczyt.VInt2)
+            Assert.Equal("/tmp/eksport Łódź", odczyt.VStr1)
+            Assert.True(odczyt.VBool3)
+            Assert.False(odczyt.VBool1)
+            Assert.Equal(12.5, odczyt.VMoney2)
+        Finally
+            sql_Exec(conn.SqlConn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UstawSQL_WithAWrongPasswordFails()
+        Dim conn As New StructBazaSQL_NonCOM With {.SqlSrv = Serwer, .SqlBaza = Baza, .SqlLogin = "sa", .SqlHaslo = "zle"}
+        Dim wynik As Boolean = True
+        Dim teksty As List(Of String) = Komunikaty(Sub() wynik = UstawSQL(conn, Form1.reg_proj, Nothing))
+        Assert.False(wynik)
+        Assert.Contains("Login failed", Assert.Single(teksty))
+    End Sub
+End Class
