@@ -64,7 +64,8 @@ Public Module Wspolne_RALSAZA
     Public Function sql_Select(ByVal conn As SqlConnection, ByVal ok As Boolean, ByVal dt As DataTable, ByVal sql As String, ByVal komunikat As String, ByVal tr As SqlTransaction, ByVal timeout As Integer) As Boolean
         If Not ok Then Return False
         Try
-            dt.Reset()
+            dt.Clear()
+            dt.Columns.Clear()
             Using cmd As New SqlCommand(sql, conn, tr)
                 cmd.CommandTimeout = timeout
                 Using da As New SqlDataAdapter(cmd)

@@ -19,6 +19,11 @@ Public Module Pomocnicy
         Return conn
     End Function
 
+    ''' <summary>A click on a button of a form that is not shown (PerformClick needs it shown).</summary>
+    Public Sub Kliknij(ByVal przycisk As Button)
+        GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(przycisk, New Object() {EventArgs.Empty})
+    End Sub
+
     ''' <summary>
     ''' Runs akcja; each message box that it opens is answered with odpowiedz. Returns their texts.
     ''' </summary>
