@@ -442,10 +442,10 @@ Public Class Form1
             ' and widths.
             sw.WriteLine("-DataWystawienia-DataSprzedazy-IdentDostawcy------------IdentOdbiorcy-TerminPlatnosci-StandardPL-SymbolDokumentu-----------")
             ' Blanks stand in for a missing date so the following fields keep their positions.
-            sw.Write("     " + dt2str(dri.Item("dok_DataWyst"), Daty2StrEnum.yyMMdd_kropka) + "       " + IIf(IsDBNull(dri.Item("dok_DataMag")), "        ", dt2str(dri.Item("dok_DataMag"), Daty2StrEnum.yyMMdd_kropka)) + "   ")
+            sw.Write("     " + dt2str(dri.Item("dok_DataWyst"), Daty2StrEnum.yyMMdd_kropka) + "       " + If(IsDBNull(dri.Item("dok_DataMag")), "        ", dt2str(dri.Item("dok_DataMag"), Daty2StrEnum.yyMMdd_kropka)) + "   ")
             ' Space rejects a negative count, so an identifier longer than 24 characters after
             ' trimming raises. The Catch below then reports a write error for this invoice.
-            sw.Write(dri.Item("IdentDost").ToString.Trim + Space(24 - dri.Item("IdentDost").ToString.Trim.Length) + "                   " + IIf(IsDBNull(dri.Item("dok_PlatTermin")), "        ", dt2str(dri.Item("dok_PlatTermin"), Daty2StrEnum.yyMMdd_kropka)))
+            sw.Write(dri.Item("IdentDost").ToString.Trim + Space(24 - dri.Item("IdentDost").ToString.Trim.Length) + "                   " + If(IsDBNull(dri.Item("dok_PlatTermin")), "        ", dt2str(dri.Item("dok_PlatTermin"), Daty2StrEnum.yyMMdd_kropka)))
             sw.WriteLine("         1     " + strFixLeng(dri.Item("dok_NrPelny").ToString.Trim, 25) + " ")
             sw.WriteLine("-KSBLOZ-------NazwaTowaru-----------------------------------CenaTransBU-----CenaTrans-------Ilosc------VAT--CenaDetal-------DataWaznosci--Seria-----------SymbolSWW------BCenaTransBU----BCenaTrans------RCeny--KodKreskowy-----")
             For cp = 0 To pozwiaz.Rows.Count - 1
@@ -461,7 +461,7 @@ Public Class Form1
                 ' VAT is written as a whole number in 4 characters, so 23 gives "23  ". A
                 ' fractional rate is rounded.
                 sw.Write(strFixLeng(CDec(dri.Item("ob_vatProc")).ToString("###0"), 4) + " ")
-                sw.Write(strFixLeng(CDec(dri.Item("ob_CenaNetto")).ToString("0.00"), 15).Replace(",", ".") + "   " + IIf(IsDBNull(dri.Item("ob_Termin")), "        ", dt2str(dri.Item("ob_Termin"), Daty2StrEnum.yyMMdd_kropka)) + "    ")
+                sw.Write(strFixLeng(CDec(dri.Item("ob_CenaNetto")).ToString("0.00"), 15).Replace(",", ".") + "   " + If(IsDBNull(dri.Item("ob_Termin")), "        ", dt2str(dri.Item("ob_Termin"), Daty2StrEnum.yyMMdd_kropka)) + "    ")
                 sw.Write(strFixLeng(dri.Item("ob_NumerSeryjny").ToString.Trim, 15) + " " + strFixLeng(dri.Item("tw_pkwiu").ToString.Trim, 14) + " ")
                 sw.Write(strFixLeng(CDec(dri.Item("ob_CenaBrutto")).ToString("0.00"), 15).Replace(",", ".") + " ")
                 sw.Write(strFixLeng(CDec(dri.Item("ob_CenaBruttoPoR")).ToString("0.00"), 15).Replace(",", ".") + " ")
