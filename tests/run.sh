@@ -3,6 +3,7 @@
 set -eo pipefail
 cd "$(dirname "$0")/.."
 bash stubs/SqlServerStandIn/start.sh
+dotnet build stubs/HostExample/HostExample.vbproj -nologo -v q
 dotnet build tests/FSInsert2Mitaria.Tests/FSInsert2Mitaria.Tests.vbproj -nologo -v q
 export MONO_IOMAP=all
 timeout 900 xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe \

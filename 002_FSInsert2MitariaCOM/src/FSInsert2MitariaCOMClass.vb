@@ -68,7 +68,7 @@ Public Class FSInsert2MitariaCOMClass
 
 
             ' The tool is expected in the same folder as this DLL.
-            DllFilename = Path.GetDirectoryName(DllFilename) & "\" & ExeFileName
+            DllFilename = Path.Combine(Path.GetDirectoryName(DllFilename), ExeFileName)
 
             ' The match is on process name only, ignoring case, so any process with that name on
             ' this machine blocks the start.
