@@ -53,7 +53,8 @@ INSERT INTO dbo.kh_parametrG VALUES ('Identyfikator dostawcy', 'Kod odbiorcy', N
 INSERT INTO dbo.tw__Towar VALUES
   (1, 'APAP500', 'Apap 500 mg, 12 tabletek', '21.20.13.0', '5909990733828', '100023456789', 'Przeciwbólowe', NULL, NULL, NULL, NULL, NULL, NULL),
   (2, 'WITC1000', 'Witamina C 1000 mg, 30 kapsułek', '21.20.11.0', '5906204017133', '100098765432', NULL, NULL, NULL, NULL, NULL, NULL, NULL),
-  (3, 'ZYWOKOST', 'Maść żywokostowa 50 g', '20.42.15.0', '5907529485129', '100055500011', NULL, NULL, NULL, NULL, NULL, NULL, NULL);
+  (3, 'ZYWOKOST', 'Maść żywokostowa 50 g', '20.42.15.0', '5907529485129', '100055500011', NULL, NULL, NULL, NULL, NULL, NULL, NULL),
+  (4, 'TRANSPORT', 'Usługa transportowa', '49.41.19.0', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL);
 INSERT INTO dbo.tw_parametr VALUES ('Kod BLOZ-12', 'Grupa', NULL, NULL, NULL, NULL, NULL, NULL);
 INSERT INTO dbo.pd_Uzytkownik VALUES (1, 'Kowalski', 'Jan', 'tajne', 1, 1, 1), (2, 'Żak', 'Łucja', 'hasło', 2, 1, 1),
   (3, 'Nowak', 'Piotr', '', 1, 1, 0);
@@ -64,7 +65,7 @@ INSERT INTO dbo.dok__Dokument VALUES
   (100, 10, 0, 1, 1, 'PZ 1/MAG', current_date - 20, current_date - 20, NULL, NULL, 1, NULL, 3000.00, 1),
   (201, 2, 0, 1, 1, 'FS 1/MAG', current_date - 10, current_date - 10, current_date + 4, 1, 1, 1, 231.20, 1),
   (202, 2, 0, 1, 2, 'FS 2/MAG', current_date - 3, current_date - 3, current_date + 11, 2, 2, NULL, 221.40, 0),
-  (203, 2, 0, 1, 3, 'FS 3/MAG', current_date, NULL, NULL, 3, 3, 1, 5.40, 1),
+  (203, 2, 0, 1, 3, 'FS 3/MAG', current_date, NULL, NULL, 3, 3, 1, 17.70, 1),
   (204, 2, 0, 2, 1, 'FS 1/HURT', current_date - 5, current_date - 5, current_date + 9, 1, 1, NULL, 46.14, 1),
   (205, 2, 0, 1, 7, 'FS 7/2013', '2013-10-10', '2013-10-10', '2013-10-24', 2, 2, NULL, 10.80, 1),
   (206, 2, 0, 1, 9, 'FS 9/2013', '2013-11-05', '2013-11-05', '2013-11-19', 1, 1, NULL, 15.38, 1);
@@ -77,10 +78,12 @@ INSERT INTO dbo.dok_Pozycja VALUES
   (212, 201, NULL, 2, NULL, 2, 1, 5, 'op.', 12.50, 12.50, 15.38, 10, 23, 56.25, 12.95, 69.20, 40.00, NULL, NULL),
   (221, 202, NULL, 1, NULL, 3, 1, 2, 'szt.', 123.00, 100.00, 123.00, 10, 23, 180.00, 41.40, 221.40, 120.00, NULL, NULL),
   (231, 203, NULL, 1, NULL, 1, 1, 1, 'op.', 5.00, 5.00, 5.40, 0, 8, 5.00, 0.40, 5.40, 3.10, NULL, NULL),
+  (232, 203, NULL, 2, NULL, 4, 1, 1, 'usł.', 10.00, 10.00, 12.30, 0, 23, 10.00, 2.30, 12.30, 0.00, NULL, NULL),
   (241, 204, NULL, 1, NULL, 2, 1, 3, 'op.', 12.50, 12.50, 15.38, 0, 23, 37.50, 8.64, 46.14, 24.00, NULL, NULL),
   (251, 205, NULL, 1, NULL, 1, 1, 2, 'op.', 5.00, 5.00, 5.40, 0, 8, 10.00, 0.80, 10.80, 6.00, NULL, NULL),
   (261, 206, NULL, 1, NULL, 2, 1, 1, 'op.', 12.50, 12.50, 15.38, 0, 23, 12.50, 2.88, 15.38, 8.00, NULL, NULL);
--- sales movements: FS 1/MAG line 1 draws 20 from batch AP2311A and 10 from AP2402B
+-- sales movements: FS 1/MAG line 1 draws 20 from batch AP2311A and 10 from AP2402B; the service
+-- line of FS 3/MAG has none
 INSERT INTO dbo.dok_MagRuch VALUES (1001, 101, 1001, 100), (1002, 102, 1002, 100), (1003, 103, 1003, 50),
   (1004, 104, 1004, 20), (2001, 211, 1001, 20), (2002, 211, 1002, 10), (2003, 212, 1003, 5),
   (2004, 221, 1004, 2), (2005, 231, 1002, 1), (2006, 241, 1003, 3), (2007, 251, 1001, 2), (2008, 261, 1003, 1);

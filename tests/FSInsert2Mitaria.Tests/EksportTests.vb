@@ -128,6 +128,8 @@ Public Class EksportTests
         Assert.Empty(Generuj(f))
         Dim linie As String() = CzytajPlik(f, "FS 3/MAG")
         Assert.Equal("     " + Dzien(0) + "                  DOST-0108                                          " + "         1     FS 3/MAG                  ", linie(7))
+        ' the service line has no delivery batch
+        Assert.Equal("              Usługa transportowa                           10.00           10.00           1.00       23   10.00                                         49.41.19.0     12.30           12.30           0.00                   ", linie(10))
     End Sub
 
     <Fact>
