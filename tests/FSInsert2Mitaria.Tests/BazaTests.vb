@@ -4,7 +4,7 @@ Public Class BazaTests
     <Fact>
     Public Sub Konfiguracja_FirstWriteCreatesTheTable_AndANewObjectReadsItBack()
         Dim conn As StructBazaSQL_NonCOM = Polacz()
-        Assert.True(sql_Exec(conn.SqlConn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0))
+        UsunKonfiguracje(conn.SqlConn)
         Try
             Dim konf As New Konfiguracja_RALSAZA(conn.SqlConn, SystemRodzajDatEnum.Konfiguracja, Form1.ProgramNumer)
             konf.VInt1 = 1
@@ -23,7 +23,7 @@ Public Class BazaTests
             Assert.False(odczyt.VBool1)
             Assert.Equal(12.5, odczyt.VMoney2)
         Finally
-            sql_Exec(conn.SqlConn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0)
+            UsunKonfiguracje(conn.SqlConn)
         End Try
     End Sub
 

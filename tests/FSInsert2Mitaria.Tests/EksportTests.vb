@@ -54,7 +54,7 @@ Public Class EksportTests
     Public Sub Konfiguracja_IsSavedOnlyWhenComplete_AndReadOnTheNextStart()
         Dim f As Form1 = FSInsert2Mitaria.My.MyProject.Forms.Form1
         f.Myconn = Polacz()
-        Assert.True(sql_Exec(f.Myconn.SqlConn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0))
+        UsunKonfiguracje(f.Myconn.SqlConn)
         Assert.True(f.init_form())
         Dim fk As New fm_konfiguracja
         fk.Show()

@@ -19,6 +19,11 @@ Public Module Pomocnicy
         Return conn
     End Function
 
+    ''' <summary>The database as it was before the program's first configuration.</summary>
+    Public Sub UsunKonfiguracje(ByVal conn As SqlClient.SqlConnection)
+        Assert.True(sql_Exec(conn, True, New String() {"DROP TABLE IF EXISTS dbo.ralsaza_konfiguracja", "DELETE FROM dbo.ins_ident WHERE ido_nazwa='ralsaza_konfiguracja'"}, "", Nothing, 0))
+    End Sub
+
     ''' <summary>A click on a button of a form that is not shown (PerformClick needs it shown).</summary>
     Public Sub Kliknij(ByVal przycisk As Button)
         GetType(Button).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(przycisk, New Object() {EventArgs.Empty})
