@@ -194,7 +194,9 @@ Public Class Konfiguracja_RALSAZA
                 Tmyst1.Rollback()
             End If
         Catch ex As Exception
-            ' If commit or rollback throws, the result is False.
+            ' If commit or rollback throws, the result is False and the id from before the call
+            ' is put back, as after a rollback.
+            RKonfId = OldRKonfId
             CStatusOk_local = False
         End Try
         '-- end ----------------------------------------------------------
@@ -482,13 +484,13 @@ Public Class Konfiguracja_RALSAZA
         Dim tmp_dt As New DataTable
 
         ' Two statements: the table at 0 and the primary key at 1. The table must exist before the
-        ' key is added.
+        ' key is added. An existing table is kept; its key is already there, so statement 1 fails
+        ' and nothing is changed.
         ReDim Preserve Statements(1)
         'transaction
         Tmyst = mycon.BeginTransaction
         '------------
-        Statements(0) = "if exists (select * from sysobjects where id = object_id('[dbo].[ralsaza_konfiguracja]') and xtype = 'U')"
-        Statements(0) += "drop table [dbo].[ralsaza_konfiguracja]" & vbCrLf
+        Statements(0) = "if not exists (select * from sysobjects where id = object_id('[dbo].[ralsaza_konfiguracja]') and xtype = 'U')" & vbCrLf
         Statements(0) += "CREATE TABLE [dbo].[ralsaza_konfiguracja] ("
         Statements(0) += "[konf_id] [int] NOT NULL , "
         Statements(0) += "[konf_prgId] [int] NOT NULL , "

@@ -64,6 +64,7 @@ Public Class fm_konfiguracja
         tx_katalog.Text = Form1.konf.VStr1
 
         cmb_twpole_wlasne.Items.Clear()
+        poz = -1
         For i = 0 To Form1.TwPolaWlasne.Length - 1
             cmb_twpole_wlasne.Items.Add(Form1.TwPolaWlasne(i))
             If Form1.konf.VInt2 = i Then poz = i
