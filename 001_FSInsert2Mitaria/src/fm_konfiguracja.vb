@@ -16,7 +16,7 @@ Public Class fm_konfiguracja
         Form1.KhPoleWybr = "kh_Pole" + (cmb_polekh.SelectedIndex + 1).ToString
         ' Product entry 0 means no field and becomes the marker "__!__"; index 3 gives "tw_Pole3".
         If cmb_twpole_wlasne.SelectedIndex > 0 Then
-            Form1.TwPoleWybr = "tw_Pole" + (cmb_twpole_wlasne.SelectedIndex).ToString
+            Form1.TwPoleWybr = "tw_Pole" + cmb_twpole_wlasne.SelectedIndex.ToString
         Else
             Form1.TwPoleWybr = "__!__"
         End If
@@ -50,9 +50,9 @@ Public Class fm_konfiguracja
     End Sub
 
     ''' <summary>
-    ''' Handles Shown despite its name; both lists are rebuilt from Form1 each time.
+    ''' Both lists are rebuilt from Form1 each time the dialog is shown.
     ''' </summary>
-    Private Sub fm_konfiguracja_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub fm_konfiguracja_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i As Integer
         Dim poz As Integer = -1
         cmb_polekh.Items.Clear()
