@@ -1,7 +1,7 @@
 Imports System.IO
 
 Public Class Form1
-    Public Const reg_proj As System.String = "Eksport FS w formacie MITARIA-TXT"
+    Public Const reg_proj As String = "Eksport FS w formacie MITARIA-TXT"
     Public Const Reg_Proj_XML As String = "FSInsert2Mitaria"
     Public Shared Reg_Proj_Wersja As String = "1.02c   19.09.2013"
 
@@ -113,7 +113,7 @@ Public Class Form1
         Dim ii As Integer
         Dim mag_ix As Integer = -1
         Dim dt As New DataTable
-        konf = New Konfiguracja_RALSAZA(Myconn.SqlConn, SystemRodzajDatEnum.Konfiguracja, FSInsert2Mitaria.Form1.ProgramNumer)
+        konf = New Konfiguracja_RALSAZA(Myconn.SqlConn, SystemRodzajDatEnum.Konfiguracja, ProgramNumer)
 
         mgx_combo.Items.Clear()
         If sql_Select(Myconn.SqlConn, True, magazyn, "SELECT mag_id, mag_Symbol+' - '+mag_nazwa as mag_nz, mag_Glowny FROM dbo.sl_Magazyn WHERE mag_status=1 ORDER BY mag_symbol", "Błąd odczytu danych magazynów", Nothing, 1500) Then
@@ -294,7 +294,6 @@ Public Class Form1
         Dim cmd As String
         Dim ok As Boolean = True
         Dim sw As StreamWriter = Nothing
-        Dim dtseria As New DataTable
         Dim intDokId As Integer
 
         intDokId = dv.Cells("dok_id").Value

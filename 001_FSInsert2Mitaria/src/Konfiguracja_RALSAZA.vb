@@ -74,7 +74,6 @@ Public Class Konfiguracja_RALSAZA
 
     'zapisanie konfiguracji
     Public Overloads Function WriteConfig(Optional ByVal SQLConnection As SqlConnection = Nothing) As Boolean
-        Dim dt As New DataTable
         Dim jakie_id As Integer
         Dim OldRKonfId As Integer
         Dim ConnForm As SqlConnection
@@ -82,8 +81,7 @@ Public Class Konfiguracja_RALSAZA
         Dim MyCommand1 As SqlCommand
 
         Dim Tmyst1 As SqlTransaction = Nothing
-        Dim CStatusOk As Boolean
-        Dim CStatusOk_local As Boolean = True
+        Dim CStatusOk As Boolean = True
         If Pinitialized = False Then
             Return False
         End If
@@ -118,15 +116,15 @@ Public Class Konfiguracja_RALSAZA
                 "," & PrgId.ToString & "," & KonfId.ToString & ")", "Błąd dodania konfiguracji programu", Tmyst1, Nothing) Then
                     RKonfId = jakie_id        'przypisanie nowego Id
                 Else
-                    CStatusOk_local = False
+                    CStatusOk = False
                 End If
                 '------------------------------------------------------
             Else
-                CStatusOk_local = False
+                CStatusOk = False
             End If
         End If
 
-        If CStatusOk_local Then
+        If CStatusOk Then
             'upadte
             SCmd = "UPDATE dbo.ralsaza_konfiguracja SET konf_int1=" & VInt1.ToString & ", konf_int2=" & _
             VInt2.ToString & ", konf_int3=" & VInt3.ToString & ", konf_int4=" & VInt4.ToString & _
@@ -176,13 +174,13 @@ Public Class Konfiguracja_RALSAZA
 
             Catch ex As Exception
                 blad("Błąd zapisu konfiguracji SQL", ex, Nothing, Nothing)
-                CStatusOk_local = False
+                CStatusOk = False
             End Try
         End If
 
         '-- zakoczcenie lub zakomitowanie transakcji ---------------------
         Try
-            If CStatusOk_local Then
+            If CStatusOk Then
                 Tmyst1.Commit()
                 ' After the first successful commit the values no longer count as defaults.
                 DefaultData = False
@@ -197,11 +195,9 @@ Public Class Konfiguracja_RALSAZA
             ' If commit or rollback throws, the result is False and the id from before the call
             ' is put back, as after a rollback.
             RKonfId = OldRKonfId
-            CStatusOk_local = False
+            CStatusOk = False
         End Try
         '-- end ----------------------------------------------------------
-
-        CStatusOk = CStatusOk_local
 
         Return CStatusOk
     End Function
