@@ -164,7 +164,6 @@ Public Class Konfiguracja_RALSAZA
                 'end parametry
                 MyCommand1.Transaction = Tmyst1
                 MyCommand1.Connection = ConnForm
-                ' 1800 seconds, which is 30 minutes.
                 MyCommand1.CommandTimeout = 1800
                 MyCommand1.CommandType = System.Data.CommandType.Text
 

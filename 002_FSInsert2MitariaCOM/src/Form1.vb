@@ -3,9 +3,6 @@ Public Class Form1
     Public Const reg_proj = "Import pozycji towarów do Rewizor GT"
     Public Shared reg_proj_Wersja As String = "1.0 11.11.2011"
 
-    ''' <summary>
-    ''' Shared fields hold one value per process, common to every Form1 instance.
-    ''' </summary>
     Public Shared Data_Waznosci_Hasla As Date
     Public Shared Liczba_Stanowisk As Integer
 
@@ -23,8 +20,5 @@ Public Class Form1
     Public Shared Haslo_Serwis As String
     Public Shared Master_Haslo_Serwis As String
 
-    ''' <summary>
-    ''' A Byte, so the number must stay within 0 to 255.
-    ''' </summary>
     Public Shared ProgramNumer As Byte = 16 'kolejny rejestrowany program
 End Class
