@@ -20,55 +20,55 @@ End Module
 ''' <summary>The host's data that a custom report gets.</summary>
 Class DaneHosta
     Implements ZestManLib.IZestawienieComDane
-    Private ReadOnly a As String()
+    Private ReadOnly argumenty As String()
 
     Sub New(ByVal args As String())
-        a = args
+        argumenty = args
     End Sub
 
     Public ReadOnly Property SerwerSQL As String Implements ZestManLib.IZestawienieComDane.SerwerSQL
         Get
-            Return a(0)
+            Return argumenty(0)
         End Get
     End Property
     Public ReadOnly Property BazaSQL As String Implements ZestManLib.IZestawienieComDane.BazaSQL
         Get
-            Return a(1)
+            Return argumenty(1)
         End Get
     End Property
     Public ReadOnly Property LoginSQL As String Implements ZestManLib.IZestawienieComDane.LoginSQL
         Get
-            Return a(2)
+            Return argumenty(2)
         End Get
     End Property
     Public ReadOnly Property HasloSQL As String Implements ZestManLib.IZestawienieComDane.HasloSQL
         Get
-            Return a(3)
+            Return argumenty(3)
         End Get
     End Property
     Public ReadOnly Property AutentykacjaWindows As Boolean Implements ZestManLib.IZestawienieComDane.AutentykacjaWindows
         Get
-            Return a(2).Length = 0
+            Return argumenty(2).Length = 0
         End Get
     End Property
     Public ReadOnly Property UzytkownikId As Integer Implements ZestManLib.IZestawienieComDane.UzytkownikId
         Get
-            Return CInt(a(4))
+            Return CInt(argumenty(4))
         End Get
     End Property
     Public ReadOnly Property UzytkownikNazwiskoImie As String Implements ZestManLib.IZestawienieComDane.UzytkownikNazwiskoImie
         Get
-            Return a(5)
+            Return argumenty(5)
         End Get
     End Property
     Public ReadOnly Property UzytkownikHaslo As String Implements ZestManLib.IZestawienieComDane.UzytkownikHaslo
         Get
-            Return a(6)
+            Return argumenty(6)
         End Get
     End Property
     Public ReadOnly Property MagazynId As Integer Implements ZestManLib.IZestawienieComDane.MagazynId
         Get
-            Return CInt(a(7))
+            Return CInt(argumenty(7))
         End Get
     End Property
 End Class
